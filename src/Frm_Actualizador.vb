@@ -342,9 +342,7 @@ Public Class Frm_Actualizador
                             DST.Tables("archivos").Rows(N).Item("estado") = "Actualizar"
                         Else
                             DST.Tables("archivos").Rows(N).Delete()
-                            If N > 0 Then
-                                N -= 1
-                            End If
+                            N -= 1
                         End If
                     Else
                         DST.Tables("archivos").Rows(N).Item("estado") = "Descargar"
@@ -472,11 +470,9 @@ Public Class Frm_Actualizador
     End Sub
     Private Function ProcesosAbiertos(ByVal Ejecutable As String) As ArrayList
         Dim Ab As New ArrayList
-        For Each proc As Process In Process.GetProcesses
+        For Each proc As Process In Process.GetProcessesByName(Ejecutable)
             If Not proc Is Nothing Then
-                If proc.ProcessName = Ejecutable Then
-                    Ab.Add(proc)
-                End If
+                Ab.Add(proc)
             End If
         Next
         Return Ab

@@ -171,4 +171,35 @@ Namespace WebService
          System.ServiceModel.XmlSerializerFormatAttribute(SupportFaults:=true)>  _
         Function ListarProductos() As System.Data.DataTable
     End Interface
+    
+    <System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
+    Partial Public Class ServicioSoapClient
+        Inherits System.ServiceModel.ClientBase(Of WebService.ServicioSoap)
+        Implements WebService.ServicioSoap
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Function Login(ByVal User As String, ByVal Password As String) As Usuario Implements WebService.ServicioSoap.Login
+            Return MyBase.Channel.Login(User, Password)
+        End Function
+        
+        Public Function TraerProductos(ByVal Id_cliente As Long) As System.Data.DataTable Implements WebService.ServicioSoap.TraerProductos
+            Return MyBase.Channel.TraerProductos(Id_cliente)
+        End Function
+        
+        Public Function TraerArchivos(ByVal Id_producto As Integer, ByVal version As String) As System.Data.DataSet Implements WebService.ServicioSoap.TraerArchivos
+            Return MyBase.Channel.TraerArchivos(Id_producto, version)
+        End Function
+        
+        Public Function Prueba(ByVal cadena As String) As String Implements WebService.ServicioSoap.Prueba
+            Return MyBase.Channel.Prueba(cadena)
+        End Function
+        
+        Public Function ListarProductos() As System.Data.DataTable Implements WebService.ServicioSoap.ListarProductos
+            Return MyBase.Channel.ListarProductos
+        End Function
+    End Class
 End Namespace
