@@ -46,6 +46,10 @@ Public Class Frm_Actualizador
 
     Private Sub Procesar()
 
+        If Not Dt.Rows.Contains(CB_ComboProductos.SelectedValue) Then
+            Exit Sub
+        End If
+
         Dim _Ejecutable As String = Dt.Rows.Find(CB_ComboProductos.SelectedValue).Item("ejecutable").ToString.Replace(".exe", "").ToUpper
         Dim arr As New ArrayList
         arr = ProcesosAbiertos(_Ejecutable)
@@ -63,10 +67,6 @@ Public Class Frm_Actualizador
         End If
 
         Dim _Version As String = ""
-
-        If Not Dt.Rows.Contains(CB_ComboProductos.SelectedValue) Then
-            Exit Sub
-        End If
 
         If Dt.Rows.Find(CB_ComboProductos.SelectedValue).Item("versionada") = 1 Then
             _Version = TraerVersion()
@@ -206,7 +206,7 @@ Public Class Frm_Actualizador
 
             P_ProgresoArchivo.Maximum = tamano
             P_ProgresoArchivo.Minimum = 0
-            Dim _Progreso As Integer = 0
+            Dim _Progreso As Long = 0
             Dim crn As New Stopwatch
             Dim VelActual As Decimal = -1
             Dim TiempoRestante As Decimal = -1
@@ -242,7 +242,7 @@ Public Class Frm_Actualizador
                         VelActual = -1
                         TiempoRestante = -1
                     Else
-                        VelActual = (20480 / (crn.ElapsedMilliseconds / 1000))
+                        VelActual = (20480 * _Contador / (crn.ElapsedMilliseconds / 1000))
                         TiempoRestante = (crn.ElapsedMilliseconds / 1000)
                     End If
                     crn.Reset()
@@ -252,7 +252,7 @@ Public Class Frm_Actualizador
                 If VelActual = -1 Then
                     LB_Velocidad.Text = "Velocidad De Descarga: No Registrada"
                 ElseIf IsNumeric(VelActual / 1024) Then
-                    LB_Velocidad.Text = "Velocidad De Descarga: " & FormatNumber(VelActual / 2048, 0) & " KB/s"
+                    LB_Velocidad.Text = "Velocidad De Descarga: " & FormatNumber(VelActual / 1024, 0) & " KB/s"
                 Else
                     LB_Velocidad.Text = "Velocidad De Descarga: No Registrada"
                 End If
@@ -260,8 +260,8 @@ Public Class Frm_Actualizador
                 If TiempoRestante = -1 Then
                     LB_TiempoRestante.Text = "Tiempo De Descarga: No Registrada"
                 ElseIf IsNumeric(TiempoRestante / 60) Then
-                    Dim Minutos As Double = Math.Floor(TiempoRestante * 60)
-                    Dim Segundos As Integer = CInt(((TiempoRestante * 60) - Minutos) * 100)
+                    Dim Minutos As Double = Math.Floor(TiempoRestante / 60)
+                    Dim Segundos As Integer = CInt(Math.Floor(TiempoRestante - Minutos * 60))
                     LB_TiempoRestante.Text = "Tiempo De Descarga: " & Ceros(Minutos, 2) & ":" & Ceros(Segundos, 2)
                 Else
                     LB_TiempoRestante.Text = "Tiempo De Descarga: No Registrada"
@@ -341,7 +341,7 @@ Public Class Frm_Actualizador
                         If ArchivosLocales.Rows.Find(DST.Tables("archivos").Rows(N).Item("nombre")).Item("hash") <> DST.Tables("archivos").Rows(N).Item("hash") Then
                             DST.Tables("archivos").Rows(N).Item("estado") = "Actualizar"
                         Else
-                            DST.Tables("archivos").Rows(N).Delete()
+                            DST.Tables("archivos").Rows.RemoveAt(N)
                             N -= 1
                         End If
                     Else

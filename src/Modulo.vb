@@ -46,6 +46,7 @@ Module Modulo
             Next
             For Each fol As DirectoryInfo In carpeta.GetDirectories
                 For Each ar In fol.GetFiles
+                    If dt.Rows.Contains(ar.Name) Then Continue For
                     dr = dt.NewRow
                     dr("Nombre") = ar.Name
                     dr("Hash") = ObtenetHash(ar)
@@ -57,7 +58,7 @@ Module Modulo
     End Function
 
     Private Function ObtenetHash(ByVal di As FileInfo) As String
-        Dim fs1 As New FileStream(di.FullName, FileMode.Open)
+        Dim fs1 As New FileStream(di.FullName, FileMode.Open, FileAccess.Read)
         Return getHash(fs1, New MD5CryptoServiceProvider)
     End Function
 

@@ -128,6 +128,7 @@ Public Module Servicio
                 Tabla.Rows.Add(Path.GetFileName(Archivo), Hash, Relativo.Substring(0, Relativo.LastIndexOf("/"c)), File.GetLastWriteTime(Archivo), Base & Relativo)
             Next
         Next
+        Conjunto.AcceptChanges() ' as a DataSet filled from a database arrives: its rows unchanged
         Return Conjunto
     End Function
 End Module

@@ -25,6 +25,8 @@ Public Class ActualizadorTests
     <Fact>
     Public Sub La_busqueda_lista_los_archivos_nuevos_y_los_cambiados_y_oculta_los_iguales()
         Dim Frm As Frm_Actualizador = Activado()
+        Buscar(Frm, "")
+        Assert.Null(Frm.DG_Archivos.DataSource)
         Copiar("Reportes")
         File.WriteAllText(Path.Combine(Modulo.Directorio_Trabajo, "Reportes", "Reportes.exe"), "otra version")
         File.Delete(Path.Combine(Modulo.Directorio_Trabajo, "Reportes", "Formatos", "factura.txt"))
@@ -78,11 +80,17 @@ Public Class ActualizadorTests
     <Fact>
     Public Sub Descargar_baja_los_archivos_crea_el_acceso_directo_y_guarda_la_licencia()
         Dim Frm As Frm_Actualizador = Activado()
-        Buscar(Frm, "Reportes")
-        Llamar(Frm.BT_Descargar, "OnClick", EventArgs.Empty)
-        For Each Archivo As String In Directory.GetFiles(Path.Combine(Datos, "Reportes"), "*", SearchOption.AllDirectories)
-            Assert.Equal(File.ReadAllBytes(Archivo), File.ReadAllBytes(Path.Combine(Modulo.Directorio_Trabajo, Archivo.Substring(Datos.Length + 1))))
-        Next
+        Dim Grande As String = Path.Combine(Datos, "Reportes", "grande.bin")
+        File.WriteAllBytes(Grande, New Byte(22 * 1024 * 1024) {})
+        Try
+            Buscar(Frm, "Reportes")
+            Llamar(Frm.BT_Descargar, "OnClick", EventArgs.Empty)
+            For Each Archivo As String In Directory.GetFiles(Path.Combine(Datos, "Reportes"), "*", SearchOption.AllDirectories)
+                Assert.Equal(File.ReadAllBytes(Archivo), File.ReadAllBytes(Path.Combine(Modulo.Directorio_Trabajo, Archivo.Substring(Datos.Length + 1))))
+            Next
+        Finally
+            File.Delete(Grande)
+        End Try
         Assert.Empty(Listados(Frm))
         Assert.Equal("[Usuario]=cliente" & vbCr & "[Password]=" & Modulo.Encriptar_Decriptar("clave") & vbCr,
                      File.ReadAllText(Path.Combine(Modulo.Directorio_Trabajo, "Licencia.sys")))

@@ -10,5 +10,12 @@ Public Class ModuloTests
         Assert.Equal("900150983CD24FB0D6963F7D28E17F72", Tabla.Rows.Find("a.txt")("hash"))
         Assert.Equal("D41D8CD98F00B204E9800998ECF8427E", Tabla.Rows.Find("b.txt")("hash"))
         Assert.Equal(0, Modulo.TraerArchivos("Ausente").Rows.Count)
+        ' The same name in a subfolder, and a file held open for reading by another program.
+        File.WriteAllText(Path.Combine(Modulo.Directorio_Trabajo, "Producto", "Sub", "a.txt"), "otro")
+        Using Abierto As New FileStream(Path.Combine(Modulo.Directorio_Trabajo, "Producto", "Sub", "b.txt"), FileMode.Open, FileAccess.Read, FileShare.Read)
+            Tabla = Modulo.TraerArchivos("Producto")
+        End Using
+        Assert.Equal(2, Tabla.Rows.Count)
+        Assert.Equal("D41D8CD98F00B204E9800998ECF8427E", Tabla.Rows.Find("b.txt")("hash"))
     End Sub
 End Class
