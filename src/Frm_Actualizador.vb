@@ -15,7 +15,7 @@ Public Class Frm_Actualizador
         BT_Actualizar_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles BT_Descargar.MouseHover
+    Private Sub BT_Descargar_MouseHover(sender As Object, e As EventArgs) Handles BT_Descargar.MouseHover
         BT_Descargar.Font = New Font("Microsoft Sans Serif", 8.25, FontStyle.Bold)
         If BT_Descargar.Text = "Detener" Then
         Else
@@ -23,7 +23,7 @@ Public Class Frm_Actualizador
         End If
     End Sub
 
-    Private Sub Button1_MouseLeave(sender As Object, e As EventArgs) Handles BT_Descargar.MouseLeave
+    Private Sub BT_Descargar_MouseLeave(sender As Object, e As EventArgs) Handles BT_Descargar.MouseLeave
         BT_Descargar.Font = New Font("Microsoft Sans Serif", 8.25)
         If BT_Descargar.Text = "Detener" Then
         Else
