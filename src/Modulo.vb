@@ -26,13 +26,13 @@ Module Modulo
         End If
         Return Text
     End Function
-    Public Function TraerArchivos(ByVal str As String) As DataTable
-        If Not IO.Directory.Exists(Directorio_Trabajo + "\" + str) Then
+    Public Function TraerArchivos(ByVal Directorio As String) As DataTable
+        If Not IO.Directory.Exists(Directorio_Trabajo + "\" + Directorio) Then
             Return New DataTable
         Else
 
             Dim carpeta As IO.DirectoryInfo, ar As IO.FileInfo, dr As DataRow, Columns(0) As DataColumn
-            carpeta = New IO.DirectoryInfo(Directorio_Trabajo + "\" + str)
+            carpeta = New IO.DirectoryInfo(Directorio_Trabajo + "\" + Directorio)
             Dim dt As New DataTable
             dt.Columns.Add("nombre", GetType(String))
             dt.Columns.Add("hash", GetType(String))
@@ -41,7 +41,7 @@ Module Modulo
             For Each ar In carpeta.GetFiles
                 dr = dt.NewRow
                 dr("Nombre") = ar.Name
-                dr("Hash") = ObtenetHash(ar)
+                dr("Hash") = ObtenerHash(ar)
                 dt.Rows.Add(dr)
             Next
             For Each fol As DirectoryInfo In carpeta.GetDirectories
@@ -49,7 +49,7 @@ Module Modulo
                     If dt.Rows.Contains(ar.Name) Then Continue For
                     dr = dt.NewRow
                     dr("Nombre") = ar.Name
-                    dr("Hash") = ObtenetHash(ar)
+                    dr("Hash") = ObtenerHash(ar)
                     dt.Rows.Add(dr)
                 Next
             Next
@@ -57,8 +57,8 @@ Module Modulo
         End If
     End Function
 
-    Private Function ObtenetHash(ByVal di As FileInfo) As String
-        Dim fs1 As New FileStream(di.FullName, FileMode.Open, FileAccess.Read)
+    Private Function ObtenerHash(ByVal ar As FileInfo) As String
+        Dim fs1 As New FileStream(ar.FullName, FileMode.Open, FileAccess.Read)
         Return getHash(fs1, New MD5CryptoServiceProvider)
     End Function
 
