@@ -316,11 +316,11 @@ Public Class Frm_Actualizador
     End Sub
 
     Private Sub ProcesarLocales()
-        Dim k As Object
+        Dim Producto As Object
 
-        k = CB_ComboProductos.SelectedItem
+        Producto = CB_ComboProductos.SelectedItem
 
-        Dim Directorio As String = k("Directorio")
+        Dim Directorio As String = Producto("Directorio")
         Dim _ArchivosNuevos As Boolean = False
 
         Dim ArchivosLocales As DataTable = TraerArchivos(Directorio)
@@ -434,8 +434,8 @@ Public Class Frm_Actualizador
             If Cnx.State = ConnectionState.Closed Then Cnx.Open()
             Dim cmd As New SqlClient.SqlCommand("UTI_Verifica_Version", Cnx)
             cmd.CommandType = CommandType.StoredProcedure
-            Dim Dt As SqlClient.SqlDataReader = cmd.ExecuteReader
-            If Dt.Read Then _Version = Dt("Version")
+            Dim Lector As SqlClient.SqlDataReader = cmd.ExecuteReader
+            If Lector.Read Then _Version = Lector("Version")
         Catch ex As Exception
         Finally
             If Cnx.State = ConnectionState.Open Then Cnx.Close()
