@@ -70,8 +70,6 @@ Module Conexion
         Else
             Dim fo As New StreamReader(_Directorio_de_Trabajo + "\conexiones.ini")
             Dim cadena As String
-            Dim primero As Boolean
-            primero = True
             Do While fo.Peek <> -1
                 cadena = fo.ReadLine()
                 If Mid(cadena, 1, 1) = "[" Then

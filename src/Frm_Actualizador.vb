@@ -51,8 +51,7 @@ Public Class Frm_Actualizador
         End If
 
         Dim _Ejecutable As String = Dt.Rows.Find(CB_ComboProductos.SelectedValue).Item("ejecutable").ToString.Replace(".exe", "").ToUpper
-        Dim arr As New ArrayList
-        arr = ProcesosAbiertos(_Ejecutable)
+        Dim arr As ArrayList = ProcesosAbiertos(_Ejecutable)
 
         If arr.Count > 0 Then
             If MsgBox("La aplicacion esta ejecutandose.¿Desea Cerrar " + CB_ComboProductos.Text + " ?", MsgBoxStyle.YesNo, "Actulizador PELLAVIO") = MsgBoxResult.Yes Then
@@ -166,8 +165,6 @@ Public Class Frm_Actualizador
         P_Progreso.Maximum = DG_Archivos.Rows.Count - 1
         P_Progreso.Minimum = 0
 
-        Dim areglo As New ArrayList
-        Dim nombre As String = ""
         Dim ejecutable As String = ""
 
         If Dt.Rows.Contains(CB_ComboProductos.SelectedValue) Then
@@ -227,8 +224,6 @@ Public Class Frm_Actualizador
                 tamanoBloque = respuesta.GetResponseStream.Read(buffer, 0, 20480)
                 _Progreso = _Progreso + tamanoBloque
 
-
-                Dim _recibido As Short = (_Progreso * 100) / (IIf(tamano = 0, 1, tamano))
                 P_ProgresoArchivo.Value = _Progreso
                 If tamanoBloque = 0 Then Exit Do
 
@@ -443,12 +438,11 @@ Public Class Frm_Actualizador
         Return _Version
     End Function
 
-    Private Sub CreateShortcut(ByVal linkName As String, ByVal NombreArchivo As String)
+    Private Sub CreateShortcut(ByVal linkPath As String, ByVal NombreArchivo As String)
 
         Dim objShell = CreateObject("WScript.shell")
         Dim DesktopPath = objShell.SpecialFolders("Desktop")
         Dim shortCut = objShell.CreateShortcut(DesktopPath & "\" & Dt.Rows.Find(CB_ComboProductos.SelectedValue).Item("Nombre") & ".lnk")
-        Dim linkPath = linkName
 
         With shortCut
             .Arguments = ""
